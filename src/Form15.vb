@@ -14,11 +14,11 @@ Public Class Form15
     ''' <summary>
     ''' img is the drawing target of gyou2 through g, and img3 that of gyou23 through g3.
     ''' </summary>
-    Dim img As New Bitmap(1300, 600)
+    Public img As New Bitmap(1300, 600)
     Dim g As Graphics = Graphics.FromImage(img)
     Dim img2 As New Bitmap(600, 600)
     Dim g2 As Graphics = Graphics.FromImage(img2)
-    Dim img3 As New Bitmap(300, 600)
+    Public img3 As New Bitmap(300, 600)
     Dim g3 As Graphics = Graphics.FromImage(img3)
     Dim img4 As New Bitmap(600, 600)
     Dim g4 As Graphics = Graphics.FromImage(img4)

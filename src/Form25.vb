@@ -15,11 +15,11 @@ Public Class Form25
     Public g4can1 As New Bitmap(600, 50)
     Dim g4c1 As Graphics = Graphics.FromImage(g4can1)
 
-    Dim img As New Bitmap(1300, 600)
+    Public img As New Bitmap(1300, 600)
     Dim g As Graphics = System.Drawing.Graphics.FromImage(img)
     Dim img2 As New Bitmap(600, 600)
     Dim g2 As Graphics = System.Drawing.Graphics.FromImage(img2)
-    Dim img3 As New Bitmap(300, 600)
+    Public img3 As New Bitmap(300, 600)
     Dim g3 As Graphics = System.Drawing.Graphics.FromImage(img3)
     Dim img4 As New Bitmap(600, 600)
     Dim g4 As Graphics = System.Drawing.Graphics.FromImage(img4)
@@ -719,9 +719,8 @@ Public Class Form25
         mnum = 0
         For i = 1 To max
             mnum = mnum + 1
-            ' Repeats until this slot's problem text differs from all earlier ones. Each slot's
-            ' code must be one kensaku handles. Otherwise str stays empty, equals the still-empty
-            ' later slots, and the loop repeats.
+            ' Repeats until this slot's problem text differs from all earlier ones. A code that
+            ' kensaku does not handle gives an empty problem, which never counts as a duplicate.
             Do
 
                 ans = ""
@@ -884,7 +883,7 @@ Public Class Form25
                 ' mondai(30) is written only on the final pass, so checking 1 to 29 covers every
                 ' slot filled so far.
                 For j = 1 To max - 1
-                    If str = mondai(j) Then
+                    If str <> "" AndAlso str = mondai(j) Then
                         seigo = True
                     End If
                 Next

@@ -1,0 +1,3 @@
+Partial Class Form16
+    Inherits InsatsuForm
+End Class

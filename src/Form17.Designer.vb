@@ -1,0 +1,3 @@
+Partial Class Form17
+    Inherits InsatsuForm
+End Class

@@ -1,0 +1,3 @@
+Partial Class Form26
+    Inherits InsatsuForm
+End Class

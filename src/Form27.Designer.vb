@@ -1,0 +1,3 @@
+Partial Class Form27
+    Inherits InsatsuForm
+End Class

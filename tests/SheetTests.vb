@@ -1,0 +1,60 @@
+''' <summary>
+''' 印刷実行 opens the problem and the answer sheet, which show the 30 items and print one page.
+''' </summary>
+Public Class SheetTests
+    ''' <summary>
+    ''' Presses 印刷実行 on the selection form f with the given codes in its slots, then checks the
+    ''' two sheets it opened: each shows its page with ink in every item's cell, and 印刷 prints
+    ''' one page. Returns the ink of the problem page.
+    ''' </summary>
+    Private Function insatsu(ByVal f As Object, ByVal codes() As String, ByVal youshi As Func(Of InsatsuForm())) As Integer
+        f.Show()
+        For i = 1 To 30
+            waku(f, i).Text = codes(i Mod codes.Length)
+        Next
+        botan(f, 1).PerformClick()
+        Application.DoEvents()
+        ' The sheets that 印刷実行 opened anew.
+        Dim mondaiyoushi As InsatsuForm = youshi()(0), kaitouyoushi As InsatsuForm = youshi()(1)
+        Assert.Same(f.canvas, mondaiyoushi.PictureBox1.Image)
+        Assert.Same(f.kotacan1, kaitouyoushi.PictureBox1.Image)
+        For k = 1 To 30
+            Assert.NotEqual(f.mondai(k), f.monkotas(k))
+            ' Problems: 650 x 123 cells below an 80 px title; answers: 300 x 40 cells.
+            Assert.True(sumi(f.canvas, New Rectangle(((k - 1) \ 15) * 650, 80 + ((k - 1) Mod 15) * 123, 650, 123)) > 50, "problem " & k)
+            Assert.True(sumi(f.kotacan1, New Rectangle(((k - 1) \ 15) * 300, ((k - 1) Mod 15) * 40, 300, 40)) > 50, "answer " & k)
+        Next
+        For Each sheet In {mondaiyoushi, kaitouyoushi}
+            Dim pages As Integer = 0
+            AddHandler sheet.PrintDocument1.PrintPage, Sub() pages += 1
+            sheet.Button1.PerformClick()
+            Assert.Equal(1, pages)
+        Next
+        Return sumi(f.canvas, New Rectangle(0, 0, 1300, 1935))
+    End Function
+
+    <Fact>
+    Public Sub Form15ShowsAndPrintsBothSheetsBoldOrPlain()
+        ui(Sub()
+            Dim f = My.Forms.Form15
+            f.RadioButton1.Checked = True
+            Dim futoji As Integer = insatsu(f, {"A1", "A2", "A3", "A4", "A5", "A6", "A7"}, Function() {My.Forms.Form16, My.Forms.Form17})
+            ' The same problems again in 細字 take less ink.
+            f.RadioButton2.Checked = True
+            My.Forms.Form16.Close()
+            My.Forms.Form16.Show()
+            Assert.True(sumi(f.canvas, New Rectangle(0, 0, 1300, 1935)) < futoji)
+            f.Close()
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Form25ShowsAndPrintsBothSheetsOf30DistinctProblems()
+        ui(Sub()
+            Dim f = My.Forms.Form25
+            insatsu(f, {"A1", "B1", "A2", "B2", "A3", "B3", "A4", "B4", "A5", "B5", "A6", "B6", "A7", "B7"}, Function() {My.Forms.Form26, My.Forms.Form27})
+            Assert.Equal(30, f.mondai.Skip(1).Take(30).Distinct().Count())
+            f.Close()
+           End Sub)
+    End Sub
+End Class
