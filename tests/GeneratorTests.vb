@@ -46,11 +46,21 @@ Public Class GeneratorTests
     End Sub
 
     <Fact>
-    Public Sub UnknownCodeGivesTwoEmptyStrings()
+    Public Sub UnknownCodeGivesTwoEmptyStringsAndAnEmptySlot()
         ui(Sub()
             For Each r In {My.Forms.Form15.kensaku("B1"), My.Forms.Form25.kensaku("C1"), My.Forms.Form25.kensaku("")}
                 Assert.Equal("", r(0))
                 Assert.Equal("", r(1))
+            Next
+            ' mon1 leaves such slots empty and fills the others.
+            For Each f In {My.Forms.Form15, My.Forms.Form25}
+                For i = 1 To 30
+                    waku(f, i).Text = If(i Mod 10 = 0, "C1", "A2")
+                Next
+                f.mon1()
+                For i = 1 To 30
+                    Assert.Equal(i Mod 10 = 0, f.mondai(i) = "")
+                Next
             Next
            End Sub)
     End Sub

@@ -20,9 +20,10 @@ Public Class SheetTests
         Assert.Same(f.kotacan1, kaitouyoushi.PictureBox1.Image)
         For k = 1 To 30
             Assert.NotEqual(f.mondai(k), f.monkotas(k))
-            ' Problems: 650 x 123 cells below an 80 px title; answers: 300 x 40 cells.
-            Assert.True(sumi(f.canvas, New Rectangle(((k - 1) \ 15) * 650, 80 + ((k - 1) Mod 15) * 123, 650, 123)) > 50, "problem " & k)
-            Assert.True(sumi(f.kotacan1, New Rectangle(((k - 1) \ 15) * 300, ((k - 1) Mod 15) * 40, 300, 40)) > 50, "answer " & k)
+            ' Problems: 650 x 123 cells below an 80 px title; answers: 300 x 40 cells. The item's
+            ' ink is looked for right of its number (k), which takes up to 56 px.
+            Assert.True(sumi(f.canvas, New Rectangle(((k - 1) \ 15) * 650 + 60, 80 + ((k - 1) Mod 15) * 123, 590, 123)) > 50, "problem " & k)
+            Assert.True(sumi(f.kotacan1, New Rectangle(((k - 1) \ 15) * 300 + 60, ((k - 1) Mod 15) * 40, 240, 40)) > 50, "answer " & k)
         Next
         For Each sheet In {mondaiyoushi, kaitouyoushi}
             Dim pages As Integer = 0
