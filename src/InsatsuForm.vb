@@ -1,5 +1,3 @@
-Imports System.Drawing.Printing
-
 ''' <summary>
 ''' What the four sheet windows share: a page of 30 numbered items, drawn by the selection form's
 ''' own renderer, shown in a scrollable box and printed by 印刷 through PrintDocument1. Form16 and

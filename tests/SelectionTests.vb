@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Text
-
 ''' <summary>
 ''' The choices of a selection form: the row buttons, and saving and loading the 30 codes.
 ''' </summary>

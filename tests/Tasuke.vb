@@ -1,7 +1,3 @@
-Imports System.Text.RegularExpressions
-
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' Helpers of the tests: the slot boxes of a selection form, ink on a page, and the value of a
 ''' problem or answer in the sheets' markup.
