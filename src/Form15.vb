@@ -214,7 +214,7 @@ Public Class Form15
                 g.DrawString(sti, fnt, Brushes.Black, xx + x2 + 3, yy)
                 x2 = x2 + sti.Length * 16
                 c = c + sti.Length
-                g.DrawArc(pen1b, x2 - sti.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + x2 - sti.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 ' Æ stacks + over - 10 px apart to form a ±, 17 px wide.
                 g.DrawString("+", fnt, Brushes.Black, xx + x2 + 3, yy - 2)
@@ -339,7 +339,7 @@ Public Class Form15
                                 xpos = xpos + 10
                             Else
                                 If sp1.Substring(k, 1) >= "a" And sp1.Substring(k, 1) <= "z" Then
-                                    g.DrawString(sp1.Substring(k, 1), fntcc, Brushes.Black, xpos, yy - 12 - 5)
+                                    g.DrawString(sp1.Substring(k, 1), fntcc, Brushes.Black, xpos, yy - 12 - 5 + 2)
                                 Else
                                     g.DrawString(sp1.Substring(k, 1), fnt, Brushes.Black, xpos, yy - 12)
                                 End If
@@ -416,6 +416,8 @@ Public Class Form15
             End If
             st = st.Remove(0, 1)
         Next
+        g3.Dispose()
+        img3.Dispose()
     End Sub
 
     ''' <summary>
@@ -509,7 +511,7 @@ Public Class Form15
                 g3.DrawString(sti, fnt, Brushes.Black, xx + x2 + 3, yy)
                 x2 = x2 + sti.Length * 16
                 c = c + sti.Length
-                g3.DrawArc(pen1b, x2 - sti.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + x2 - sti.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + x2 + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + x2 + 3, yy + 8)
@@ -677,6 +679,8 @@ Public Class Form15
             End If
             st = st.Remove(0, 1)
         Next
+        gk.Dispose()
+        imgk.Dispose()
     End Sub
 
     ''' <summary>

@@ -199,7 +199,7 @@ Public Class Form25
                 g.DrawString(st1, fnt, Brushes.Black, xx + j + 3, yy)
                 j = j + (st1.Length * 16)
                 xr = xr + st1.Length
-                g.DrawArc(pen1b, j - (st1.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + j - (st1.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 ' Draws ± by stacking + and then - 10 px lower.
@@ -332,7 +332,7 @@ Public Class Form25
                                 g.DrawString("2", fntt, Brushes.Black, (hmx1) + 4, yy - 12)
                                 hmx1 = hmx1 + 10
                             ElseIf st1.Substring(ii, 1) >= "a" And st1.Substring(ii, 1) <= "z" Then
-                                g.DrawString(st1.Substring(ii, 1), fntcc, Brushes.Black, hmx1, (yy - 12) - 5)
+                                g.DrawString(st1.Substring(ii, 1), fntcc, Brushes.Black, hmx1, (yy - 12) - 5 + 2)
                                 hmx1 = hmx1 + 14
                             Else
                                 g.DrawString(st1.Substring(ii, 1), fnt, Brushes.Black, hmx1, yy - 12)
@@ -411,6 +411,8 @@ Public Class Form25
             st = st.Remove(0, 1)
 
         Next
+        g5.Dispose()
+        img5.Dispose()
 
     End Sub
     ''' <summary>
@@ -508,7 +510,7 @@ Public Class Form25
                 g3.DrawString(st1, fnt, Brushes.Black, xx + j + 3, yy)
                 j = j + (st1.Length * 16)
                 xr = xr + st1.Length
-                g3.DrawArc(pen1b, j - (st1.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + j - (st1.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + j + 3, yy - 2)
@@ -701,6 +703,8 @@ Public Class Form25
             st = st.Remove(0, 1)
 
         Next
+        g5.Dispose()
+        img5.Dispose()
 
     End Sub
     Public Sub mon1()

@@ -58,4 +58,29 @@ Public Class SheetTests
             f.Close()
            End Sub)
     End Sub
+
+    ''' <summary>
+    ''' The arc that ¢…¢ puts over its text stays over the text when the item starts right of the
+    ''' target's edge.
+    ''' </summary>
+    <Fact>
+    Public Sub ArcMarkStandsOverItsText()
+        ui(Sub()
+            For Each f As Object In {My.Forms.Form15, My.Forms.Form25}
+                For Each mato As Bitmap In {f.img, f.img3}
+                    ' Ink right of the start, for the text alone and then for the text with its arc.
+                    Dim ink As New List(Of Integer)
+                    For Each s In {"@AB@", "¢AB¢"}
+                        Using g As Graphics = Graphics.FromImage(mato)
+                            g.Clear(Color.White)
+                        End Using
+                        If mato Is f.img Then f.gyou2(100, 0, s, 20) Else f.gyou23(100, 0, s, 20)
+                        Assert.Equal(0, sumi(mato, New Rectangle(0, 0, 100, 40)))
+                        ink.Add(sumi(mato, New Rectangle(100, 0, 60, 40)))
+                    Next
+                    Assert.True(ink(1) > ink(0))
+                Next
+            Next
+           End Sub)
+    End Sub
 End Class
