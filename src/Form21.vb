@@ -49,7 +49,7 @@ Public Class Form21
     Sub insubunkai25()
         Dim a, b As Integer
         Dim c As Integer = hizero(2)
-        Dim m As String = "(" & narabe(1, "x", c, "y") & ")"
+        Dim m As String = kakko(1, "x", c, "y")
         kumi(a, b)
         dai = narabe(1, m & "^", a + b, m, a * b, "")
         kota = kakko(1, "x", c, "y", a, "") & kakko(1, "x", c, "y", b, "")

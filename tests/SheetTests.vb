@@ -15,7 +15,8 @@ Public Class SheetTests
         botan(f, 1).PerformClick()
         Application.DoEvents()
         ' The sheets that 印刷実行 opened anew.
-        Dim mondaiyoushi As InsatsuForm = youshi()(0), kaitouyoushi As InsatsuForm = youshi()(1)
+        Dim sheets As InsatsuForm() = youshi()
+        Dim mondaiyoushi As InsatsuForm = sheets(0), kaitouyoushi As InsatsuForm = sheets(1)
         Assert.Same(f.canvas, mondaiyoushi.PictureBox1.Image)
         Assert.Same(f.kotacan1, kaitouyoushi.PictureBox1.Image)
         For k = 1 To 30
