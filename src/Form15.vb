@@ -110,11 +110,9 @@ Public Class Form15
     ''' 2 or 3 markers.
     ''' </summary>
     Sub gyou2(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
-        ' These locals hide the fields img3 and g3 of the same name. In this method, bracket
-        ' glyphs go to a private scratch bitmap and all output goes to g. gyou23 draws to the
-        ' field g3 instead.
-        Dim img3 As New Bitmap(50, 100)
-        Dim g3 As Graphics = Graphics.FromImage(img3)
+        ' Bracket glyphs go to the scratch bitmap imgk, as in gyou23, and all output goes to g.
+        Dim imgk As New Bitmap(50, 100)
+        Dim gk As Graphics = Graphics.FromImage(imgk)
         Dim x2, y2, ser, gyoukan, i, j, k, c, wd, x1, xpos, ypos, xk, sp3, xe As Integer
         Dim sti, str1, sp1, sp2 As String
         '1行列用sub
@@ -143,27 +141,27 @@ Public Class Form15
                 ' A bracket is drawn into the 50x100 scratch bitmap and stretched to 50x200 on
                 ' output, so it stands twice as tall as the text. The white fill clears the
                 ' previous bracket from the scratch bitmap first.
-                g3.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g3.DrawString("(", fnt, Brushes.Black, -7, 0)
-                g.DrawImage(img3, xx + x2 + 5, yy - 12, 50, 200)
+                gk.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                gk.DrawString("(", fnt, Brushes.Black, -7, 0)
+                g.DrawImage(imgk, xx + x2 + 5, yy - 12, 50, 200)
                 x2 = x2 + 11
                 c = c + 1
             ElseIf Strings.Left(st, 1) = "Ì" Then
-                g3.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g3.DrawString(")", fnt, Brushes.Black, -4, 0)
-                g.DrawImage(img3, xx + x2 + 3, yy - 12, 50, 200)
+                gk.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                gk.DrawString(")", fnt, Brushes.Black, -4, 0)
+                g.DrawImage(imgk, xx + x2 + 3, yy - 12, 50, 200)
                 x2 = x2 + 14 - 5 + 3
                 c = c + 1
             ElseIf Strings.Left(st, 1) = "Ú" Then
-                g3.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g3.DrawString("{", fnt, Brushes.Black, -7, 0)
-                g.DrawImage(img3, xx + x2 + 5, yy - 12, 50, 200)
+                gk.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                gk.DrawString("{", fnt, Brushes.Black, -7, 0)
+                g.DrawImage(imgk, xx + x2 + 5, yy - 12, 50, 200)
                 x2 = x2 + 11
                 c = c + 1
             ElseIf Strings.Left(st, 1) = "Ù" Then
-                g3.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g3.DrawString("}", fnt, Brushes.Black, -4, 0)
-                g.DrawImage(img3, xx + x2 + 3, yy - 12, 50, 200)
+                gk.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                gk.DrawString("}", fnt, Brushes.Black, -4, 0)
+                g.DrawImage(imgk, xx + x2 + 3, yy - 12, 50, 200)
                 x2 = x2 + 14 - 5 + 3
                 c = c + 1
             ElseIf Strings.Left(st, 1) = "&" Then ' ルートの data例:&√8&
@@ -416,8 +414,8 @@ Public Class Form15
             End If
             st = st.Remove(0, 1)
         Next
-        g3.Dispose()
-        img3.Dispose()
+        gk.Dispose()
+        imgk.Dispose()
     End Sub
 
     ''' <summary>
