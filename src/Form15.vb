@@ -113,7 +113,7 @@ Public Class Form15
         ' Bracket glyphs go to the scratch bitmap imgk, as in gyou23, and all output goes to g.
         Dim imgk As New Bitmap(50, 100)
         Dim gk As Graphics = Graphics.FromImage(imgk)
-        Dim x2, y2, ser, gyoukan, i, j, k, c, wd, x1, xpos, ypos, xk, sp3, xe As Integer
+        Dim x2, y2, ser, gyoukan, i, j, k, c, wd, x1, xpos, xfugou, xk, sp3, xe As Integer
         Dim sti, str1, sp1, sp2 As String
         '1行列用sub
         gyoukan = 40
@@ -267,7 +267,7 @@ Public Class Form15
                         x1 = 0
                         xe = 0
                         xk = 0
-                        ypos = 0
+                        xfugou = 0
                         For k = 0 To sp1.Length - 1
                             If sp1.Substring(k, 1) = "√" Then
                                 g.DrawString("√", fnt, Brushes.Black, xpos, yy - 12)
@@ -292,7 +292,7 @@ Public Class Form15
                             End If
                             If wd = 6 Then
                                 If sp1.Substring(k, 1) = "+" Or sp1.Substring(k, 1) = "-" Then
-                                    ypos = xpos + 5 - 14 ' ±の位置に戻す
+                                    xfugou = xpos + 5 - 14 ' ±の位置に戻す
                                 End If
                             End If
                         Next
@@ -317,7 +317,7 @@ Public Class Form15
                         x1 = 0
                         xe = 0
                         xk = 0
-                        ypos = 0
+                        xfugou = 0
                         For k = 0 To sp1.Length - 1
                             ' A √ in the numerator starts an overline at x1. wd = 6 widens both
                             ' the bar and the advance, and xk moves the denominator 2 px to the
@@ -343,12 +343,12 @@ Public Class Form15
                                 End If
                                 xpos = xpos + 14
                             End If
-                            ' After a √ has been seen, a following + or - records in ypos where
+                            ' After a √ has been seen, a following + or - records in xfugou where
                             ' the overline must stop, so the line covers the radicand and not the
                             ' term after the sign.
                             If wd = 6 Then
                                 If sp1.Substring(k, 1) = "+" Or sp1.Substring(k, 1) = "-" Then
-                                    ypos = xpos + 5 - 14 ' ±の位置に戻す
+                                    xfugou = xpos + 5 - 14 ' ±の位置に戻す
                                 End If
                             End If
                         Next
@@ -356,8 +356,8 @@ Public Class Form15
                             xe = xpos + 5
                             ' The overline stops at the sign when one was found after the √.
                             ' Otherwise it runs to 5 px past the last numerator character.
-                            If xe > ypos And ypos > 0 Then
-                                g.DrawLine(pen1b, x1, yy - 11, ypos, yy - 11) ' 分子の上線の表示
+                            If xe > xfugou And xfugou > 0 Then
+                                g.DrawLine(pen1b, x1, yy - 11, xfugou, yy - 11) ' 分子の上線の表示
                             Else
                                 g.DrawLine(pen1b, x1, yy - 11, xe, yy - 11)
                             End If
@@ -426,7 +426,7 @@ Public Class Form15
     Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
         Dim imgk As New Bitmap(50, 100)
         Dim gk As Graphics = Graphics.FromImage(imgk)
-        Dim x2, y2, ser, gyoukan, i, j, k, c, wd, x1, xpos, ypos, xk, sp3, xe As Integer
+        Dim x2, y2, ser, gyoukan, i, j, k, c, wd, x1, xpos, xfugou, xk, sp3, xe As Integer
         Dim sti, str1, sp1, sp2 As String
         '1行列用sub
         gyoukan = 40
@@ -552,7 +552,7 @@ Public Class Form15
                         x1 = 0
                         xe = 0
                         xk = 0
-                        ypos = 0
+                        xfugou = 0
                         For k = 0 To sp1.Length - 1
                             If sp1.Substring(k, 1) = "√" Then
                                 g3.DrawString("√", fnt, Brushes.Black, xpos, yy - 12)
@@ -577,7 +577,7 @@ Public Class Form15
                             End If
                             If wd = 6 Then
                                 If sp1.Substring(k, 1) = "+" Or sp1.Substring(k, 1) = "-" Then
-                                    ypos = xpos + 5 - 14 ' ±の位置に戻す
+                                    xfugou = xpos + 5 - 14 ' ±の位置に戻す
                                 End If
                             End If
                         Next
@@ -599,7 +599,7 @@ Public Class Form15
                         x1 = 0
                         xe = 0
                         xk = 0
-                        ypos = 0
+                        xfugou = 0
                         For k = 0 To sp1.Length - 1
                             If sp1.Substring(k, 1) = "√" Then
                                 g3.DrawString("√", fnt, Brushes.Black, xpos, yy - 12)
@@ -624,14 +624,14 @@ Public Class Form15
                             End If
                             If wd = 6 Then
                                 If sp1.Substring(k, 1) = "+" Or sp1.Substring(k, 1) = "-" Then
-                                    ypos = xpos + 5 - 14 ' ±の位置に戻す
+                                    xfugou = xpos + 5 - 14 ' ±の位置に戻す
                                 End If
                             End If
                         Next
                         If wd = 6 Then
                             xe = xpos + 5
-                            If xe > ypos And ypos > 0 Then
-                                g3.DrawLine(pen1b, x1, yy - 11, ypos, yy - 11) ' 分子の上線の表示
+                            If xe > xfugou And xfugou > 0 Then
+                                g3.DrawLine(pen1b, x1, yy - 11, xfugou, yy - 11) ' 分子の上線の表示
                             Else
                                 g3.DrawLine(pen1b, x1, yy - 11, xe, yy - 11)
                             End If
