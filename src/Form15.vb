@@ -254,14 +254,14 @@ Public Class Form15
                 ElseIf sp2 = "1" Then
                     g.DrawString(sp1, fnt, Brushes.Black, xx + x2, yy)
                     x2 = x2 + sp1.Length * 15
-                    c = c + sp1.ToString.Length
+                    c = c + sp1.Length
                 Else
                     ' Stacked form. The numerator sits 12 px above yy, the denominator 11 px below
                     ' it (23 + yy - 12), and the bar lies between them at yy + 13. The shorter
                     ' part is shifted 7 px, half a character, for each character of difference.
                     ' Example: numerator "1" over denominator "x+2" gives sp3 = (3 - 1) * 7 = 14.
-                    If sp1.ToString.Length < sp2.ToString.Length Then
-                        sp3 = (sp2.ToString.Length - sp1.ToString.Length) * 7
+                    If sp1.Length < sp2.Length Then
+                        sp3 = (sp2.Length - sp1.Length) * 7
                         xpos = xx + x2 + 5
                         wd = 0
                         x1 = 0
@@ -306,12 +306,12 @@ Public Class Form15
                         ' sp3 is reused here as the bar length: 13 px per denominator character
                         ' plus 5. Example: "x+2" gives 44, so the bar runs from xx+x2+5 to
                         ' xx+x2+57 and x2 advances by 56.
-                        sp3 = (sp2.ToString.Length * 13) + 5
+                        sp3 = (sp2.Length * 13) + 5
                         g.DrawLine(pen1b, xx + x2 + 5, 25 + yy - 12, xx + x2 + sp3 + 13, 25 + yy - 12)
                         x2 = x2 + sp3 + 7 + 5
-                        c = c + sp2.ToString.Length + 1
+                        c = c + sp2.Length + 1
                     Else
-                        sp3 = (sp1.ToString.Length - sp2.ToString.Length) * 7
+                        sp3 = (sp1.Length - sp2.Length) * 7
                         xpos = xx + x2 + 5
                         wd = 0
                         x1 = 0
@@ -372,10 +372,10 @@ Public Class Form15
                         ' Bar length when the numerator is the longer part: 14 px per numerator
                         ' character plus 5, then 7 and wd more. Example: "√3+1" over "2" gives sp3
                         ' = 61, a bar from +5 to +74, and an advance of 74.
-                        sp3 = (sp1.ToString.Length * 14) + 5
+                        sp3 = (sp1.Length * 14) + 5
                         g.DrawLine(pen1b, xx + x2 + 5, 25 + yy - 12, xx + x2 + sp3 + 7 + wd, 25 + yy - 12)
                         x2 = x2 + sp3 + 7 + 5 + wd - 5
-                        c = c + sp1.ToString.Length + 1
+                        c = c + sp1.Length + 1
                     End If
                 End If
             Else
@@ -543,10 +543,10 @@ Public Class Form15
                 ElseIf sp2 = "1" Then
                     g3.DrawString(sp1, fnt, Brushes.Black, xx + x2, yy)
                     x2 = x2 + sp1.Length * 15
-                    c = c + sp1.ToString.Length
+                    c = c + sp1.Length
                 Else
-                    If sp1.ToString.Length < sp2.ToString.Length Then
-                        sp3 = (sp2.ToString.Length - sp1.ToString.Length) * 7
+                    If sp1.Length < sp2.Length Then
+                        sp3 = (sp2.Length - sp1.Length) * 7
                         xpos = xx + x2 + 5
                         wd = 0
                         x1 = 0
@@ -588,12 +588,12 @@ Public Class Form15
                                 g3.DrawString(sp2.Substring(j, 1), fnt, Brushes.Black, xx + x2 + 5 + 15 * j, 23 + yy - 12)
                             End If
                         Next
-                        sp3 = (sp2.ToString.Length * 13) + 5
+                        sp3 = (sp2.Length * 13) + 5
                         g3.DrawLine(pen1b, xx + x2 + 5, 25 + yy - 12, xx + x2 + sp3 + 13, 25 + yy - 12)
                         x2 = x2 + sp3 + 7 + 5
-                        c = c + sp2.ToString.Length + 1
+                        c = c + sp2.Length + 1
                     Else
-                        sp3 = (sp1.ToString.Length - sp2.ToString.Length) * 7
+                        sp3 = (sp1.Length - sp2.Length) * 7
                         xpos = xx + x2 + 5
                         wd = 0
                         x1 = 0
@@ -643,10 +643,10 @@ Public Class Form15
                                 g3.DrawString(sp2.Substring(j, 1), fnt, Brushes.Black, xx + x2 + 5 + sp3 + xk + 15 * j, 23 + yy - 12)
                             End If
                         Next
-                        sp3 = (sp1.ToString.Length * 14) + 5
+                        sp3 = (sp1.Length * 14) + 5
                         g3.DrawLine(pen1b, xx + x2 + 5, 25 + yy - 12, xx + x2 + sp3 + 7 + wd, 25 + yy - 12)
                         x2 = x2 + sp3 + 7 + 5 + wd - 5
-                        c = c + sp1.ToString.Length + 1
+                        c = c + sp1.Length + 1
                     End If
                 End If
             Else

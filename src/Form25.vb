@@ -247,13 +247,13 @@ Public Class Form25
                 ElseIf st2 = "1" Then
                     g.DrawString(st1, fnt, Brushes.Black, xx + j, yy)
                     j = j + st1.Length * 15
-                    xr = xr + st1.ToString.Length
+                    xr = xr + st1.Length
                 Else
 
-                    If st1.ToString.Length < st2.ToString.Length Then
+                    If st1.Length < st2.Length Then
                         'st1のほうが短い場合
                         '分子を先に計算
-                        hmx = (st2.ToString.Length - st1.ToString.Length) * 7
+                        hmx = (st2.Length - st1.Length) * 7
                         hmx1 = xx + j + 5
                         ruix = 0
                         hmx2 = 0
@@ -300,16 +300,16 @@ Public Class Form25
                             End If
                         Next
                         '分数の横線を引く
-                        stx1 = st2.ToString.Length * 13 + 5
+                        stx1 = st2.Length * 13 + 5
                         g.DrawLine(pen1b, xx + j + 5, 25 + yy - 12, xx + j + stx1 + 13, 25 + yy - 12)
 
                         j = j + stx1 + 7 + 5
 
-                        xr = xr + st2.ToString.Length + 1
+                        xr = xr + st2.Length + 1
                     Else
                         'st2のほうが短い場合
                         '分子を先に計算
-                        hmx = (st1.ToString.Length - st2.ToString.Length) * 7
+                        hmx = (st1.Length - st2.Length) * 7
                         hmx1 = xx + j + 5
                         ruix = 0
                         hmx2 = 0
@@ -363,10 +363,10 @@ Public Class Form25
                             End If
                         Next
                         '分数の横線を引く
-                        stx1 = st1.ToString.Length * 14 + 5
+                        stx1 = st1.Length * 14 + 5
                         g.DrawLine(pen1b, xx + j + 5, 25 + yy - 12, xx + j + stx1 + 7 + ruix, 25 + yy - 12)
                         j = j + stx1 + 7 + 5 + ruix - 5
-                        xr = xr + st1.ToString.Length + 1
+                        xr = xr + st1.Length + 1
                     End If
                 End If
 
@@ -552,13 +552,13 @@ Public Class Form25
                 ElseIf st2 = "1" Then
                     g3.DrawString(st1, fnt, Brushes.Black, xx + j, yy)
                     j = j + st1.Length * 15
-                    xr = xr + st1.ToString.Length
+                    xr = xr + st1.Length
                 Else
 
-                    If st1.ToString.Length < st2.ToString.Length Then
+                    If st1.Length < st2.Length Then
                         'st1のほうが短い場合
                         '分子を先に計算
-                        hmx = (st2.ToString.Length - st1.ToString.Length) * 7
+                        hmx = (st2.Length - st1.Length) * 7
                         hmx1 = xx + j + 5
                         ruix = 0
                         hmx2 = 0
@@ -602,16 +602,16 @@ Public Class Form25
                             End If
                         Next
                         '分数の横線を引く
-                        stx1 = st2.ToString.Length * 13 + 5
+                        stx1 = st2.Length * 13 + 5
                         g3.DrawLine(pen1b, xx + j + 5, 25 + yy - 12, xx + j + stx1 + 13, 25 + yy - 12)
 
                         j = j + stx1 + 7 + 5
 
-                        xr = xr + st2.ToString.Length + 1
+                        xr = xr + st2.Length + 1
                     Else
                         'st2のほうが短い場合
                         '分子を先に計算
-                        hmx = (st1.ToString.Length - st2.ToString.Length) * 7
+                        hmx = (st1.Length - st2.Length) * 7
                         hmx1 = xx + j + 5
                         ruix = 0
                         hmx2 = 0
@@ -662,10 +662,10 @@ Public Class Form25
                             End If
                         Next
                         '分数の横線を引く
-                        stx1 = st1.ToString.Length * 14 + 5
+                        stx1 = st1.Length * 14 + 5
                         g3.DrawLine(pen1b, xx + j + 5, 25 + yy - 12, xx + j + stx1 + 7 + ruix, 25 + yy - 12)
                         j = j + stx1 + 7 + 5 + ruix - 5
-                        xr = xr + st1.ToString.Length + 1
+                        xr = xr + st1.Length + 1
                     End If
                 End If
 
