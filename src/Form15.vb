@@ -113,8 +113,8 @@ Public Class Form15
         ' Bracket glyphs go to the scratch bitmap imgk, as in gyou23, and all output goes to g.
         Dim imgk As New Bitmap(50, 100)
         Dim gk As Graphics = Graphics.FromImage(imgk)
-        Dim x2, y2, ser, gyoukan, i, j, k, c, wd, x1, xpos, xfugou, xk, sp3, xe As Integer
-        Dim sti, str1, sp1, sp2 As String
+        Dim x2, ser, gyoukan, i, j, k, c, wd, x1, xpos, xfugou, xk, sp3, xe As Integer
+        Dim sti, sp1, sp2 As String
         '1行列用sub
         gyoukan = 40
         ' Every glyph is placed relative to this shifted yy. Fraction numerators and the Ò and Ó
@@ -407,7 +407,6 @@ Public Class Form15
                     st = st + " "
                     st = st.Remove(0, 1)
                 End If
-                y2 = x2
                 c = 0
                 yy = yy + gyoukan
                 x2 = 0
@@ -426,8 +425,8 @@ Public Class Form15
     Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
         Dim imgk As New Bitmap(50, 100)
         Dim gk As Graphics = Graphics.FromImage(imgk)
-        Dim x2, y2, ser, gyoukan, i, j, k, c, wd, x1, xpos, xfugou, xk, sp3, xe As Integer
-        Dim sti, str1, sp1, sp2 As String
+        Dim x2, ser, gyoukan, i, j, k, c, wd, x1, xpos, xfugou, xk, sp3, xe As Integer
+        Dim sti, sp1, sp2 As String
         '1行列用sub
         gyoukan = 40
         yy = 12 + yy
@@ -670,7 +669,6 @@ Public Class Form15
                     st = st + " "
                     st = st.Remove(0, 1)
                 End If
-                y2 = x2
                 c = 0
                 yy = yy + gyoukan
                 x2 = 0
@@ -686,7 +684,7 @@ Public Class Form15
     ''' using the type chosen in ComboBox1 to ComboBox30.
     ''' </summary>
     Sub mon1()
-        Dim j, s As Integer
+        Dim s As Integer
         Dim str1, retstr, retstr2 As String
         Dim kensawk As Boolean = False
         Dim kotai(2) As String
@@ -698,9 +696,7 @@ Public Class Form15
         For i = 1 To s
             mondai(i) = ""
         Next
-        j = 0
         For i = 1 To s
-            j = j + 1
             kensawk = True
             ' Draws again while the new problem equals one already placed in an earlier slot, so
             ' the 30 problems come out distinct. This relies on the generator giving a different
@@ -871,9 +867,8 @@ Public Class Form15
                     End If
                 Next k
             Loop
-            ' j always equals i.
-            mondai(j) = retstr
-            monkotas(j) = retstr2
+            mondai(i) = retstr
+            monkotas(i) = retstr2
         Next i
     End Sub
     ''' <summary>
@@ -883,11 +878,9 @@ Public Class Form15
     ''' never set.
     ''' </summary>
     Function kensaku(ByVal st As String) As String()
-        Dim retstr2 As String
         Dim ret(2) As String
         ret(0) = ""
         ret(1) = ""
-        retstr2 = ""
 
         Select Case st
             Case "A1"
@@ -1020,10 +1013,9 @@ Public Class Form15
         ' GetFullPath resolves the folder against the current working directory, not the program's
         ' folder.
         Dim stf As String = Path.GetFullPath(".\dataIN11\")
-        Dim folder As String = stf
 
-        If System.IO.Directory.Exists(folder) = False Then
-            MessageBox.Show("フォルダー[" + folder + "]は存在しませんので，作成します。")
+        If System.IO.Directory.Exists(stf) = False Then
+            MessageBox.Show("フォルダー[" + stf + "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(stf)
         End If
 
@@ -1149,12 +1141,10 @@ Public Class Form15
     ''' lists hold bare file names, which Button8 and Button9 append to the folder path.
     ''' </summary>
     Private Sub ComboBox37_MouseMove(sender As Object, e As MouseEventArgs) Handles ComboBox37.MouseMove
-        Dim wref As StreamReader = Nothing
         Dim stf As String = Path.GetFullPath(".\dataIN11\")
-        Dim folder As String = stf
 
-        If System.IO.Directory.Exists(folder) = False Then
-            MessageBox.Show("フォルダー[" + folder + "]は存在しませんので，作成します。")
+        If System.IO.Directory.Exists(stf) = False Then
+            MessageBox.Show("フォルダー[" + stf + "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(stf)
         End If
         ComboBox37.Items.Clear()
@@ -1165,8 +1155,7 @@ Public Class Form15
             ComboBox37.Items.Add(System.IO.Path.GetFileName(file))
         Next
 
-        Dim files1 As String() = System.IO.Directory.GetFiles(stf)
-        For Each file1 As String In files1
+        For Each file1 As String In files
             ComboBox38.Items.Add(System.IO.Path.GetFileName(file1))
         Next
 
@@ -1177,12 +1166,10 @@ Public Class Form15
     ''' Same refresh as ComboBox37_MouseMove.
     ''' </summary>
     Private Sub ComboBox38_MouseMove(sender As Object, e As MouseEventArgs) Handles ComboBox38.MouseMove
-        Dim wref As StreamReader = Nothing
         Dim stf As String = Path.GetFullPath(".\dataIN11\")
-        Dim folder As String = stf
 
-        If System.IO.Directory.Exists(folder) = False Then
-            MessageBox.Show("フォルダー[" + folder + "]は存在しませんので，作成します。")
+        If System.IO.Directory.Exists(stf) = False Then
+            MessageBox.Show("フォルダー[" + stf + "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(stf)
         End If
         ComboBox37.Items.Clear()
@@ -1193,8 +1180,7 @@ Public Class Form15
             ComboBox37.Items.Add(System.IO.Path.GetFileName(file))
         Next
 
-        Dim files1 As String() = System.IO.Directory.GetFiles(stf)
-        For Each file1 As String In files1
+        For Each file1 As String In files
             ComboBox38.Items.Add(System.IO.Path.GetFileName(file1))
         Next
 

@@ -96,10 +96,10 @@ Public Class Form25
     ''' </summary>
     Public Sub gyou2(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
         'su文字当たりで改行する。
-        Dim stx1, sty1, stx2, sty2 As Integer
+        Dim stx1 As Integer
         Dim i, j, pos As Integer
         Dim xr, hs, hmx, hmx1, hmx2, hmx3, hmx4, ruix, ruix2 As Integer
-        Dim st1, st2, stm, stm1 As String
+        Dim st1, st2 As String
         Dim img5 As New Bitmap(50, 100)
         Dim g5 As Graphics = Graphics.FromImage(img5)
         ' Row height is 40 px. The first row starts 12 px below yy to leave room for numerators
@@ -401,7 +401,6 @@ Public Class Form25
 
                     st = st.Remove(0, 1)
                 End If
-                stx1 = j
                 xr = 0
                 yy = yy + hs
                 j = 0
@@ -421,10 +420,10 @@ Public Class Form25
     ''' </summary>
     Public Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
         'su文字当たりで改行する。
-        Dim stx1, sty1, stx2, sty2 As Integer
+        Dim stx1 As Integer
         Dim i, j, pos As Integer
         Dim xr, hs, hmx, hmx1, hmx2, hmx3, hmx4, ruix, ruix2 As Integer
-        Dim st1, st2, stm, stm1 As String
+        Dim st1, st2 As String
         Dim img5 As New Bitmap(50, 100)
         Dim g5 As Graphics = Graphics.FromImage(img5)
         hs = 40
@@ -694,7 +693,6 @@ Public Class Form25
 
                     st = st.Remove(0, 1)
                 End If
-                stx1 = j
                 xr = 0
                 yy = yy + hs
                 j = 0
@@ -708,7 +706,7 @@ Public Class Form25
 
     End Sub
     Public Sub mon1()
-        Dim mnum, max As Integer
+        Dim max As Integer
         Dim st, ans, str As String
         Dim seigo As Boolean
         Dim strr(2) As String
@@ -720,9 +718,7 @@ Public Class Form25
         For i = 1 To max
             mondai(i) = ""
         Next
-        mnum = 0
         For i = 1 To max
-            mnum = mnum + 1
             ' Repeats until this slot's problem text differs from all earlier ones. A code that
             ' kensaku does not handle gives an empty problem, which never counts as a duplicate.
             Do
@@ -895,10 +891,9 @@ Public Class Form25
 
             Loop Until seigo = False
 
-            ' mnum always equals i here, so slot k of the form lands in mondai(k) and monkotas(k),
-            ' and index 0 stays unused.
-            mondai(mnum) = str
-            monkotas(mnum) = ans
+            ' Slot k of the form lands in mondai(k) and monkotas(k), and index 0 stays unused.
+            mondai(i) = str
+            monkotas(i) = ans
 
         Next
 
@@ -1057,20 +1052,17 @@ Public Class Form25
     Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
         Dim sw As System.IO.StreamWriter = Nothing
         Dim fd As String
-        Dim dn As String
 
         ' The folder is resolved against the current working directory, which may differ from the
         ' program's folder. The trailing backslash lets the file name be appended directly.
         fd = Path.GetFullPath(".\dataIN22\")
 
 
-        dn = fd
-
         '指定するフォルダーが存在するか確認する
-        If Not System.IO.Directory.Exists(dn) Then
+        If Not System.IO.Directory.Exists(fd) Then
             'フォルダーを作成する
             System.Windows.Forms.MessageBox.Show(
-            "フォルダー[" + dn + "]は存在しませんので，作成します。")
+            "フォルダー[" + fd + "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(fd)
         End If
         ' The folder is checked and created before the name check, so it exists even when saving
@@ -1205,19 +1197,15 @@ Public Class Form25
     End Sub
 
     Private Sub ComboBox37_MouseMove(sender As Object, e As MouseEventArgs) Handles ComboBox37.MouseMove
-        Dim sr As System.IO.StreamReader = Nothing
-
         Dim filepath As String
 
         filepath = Path.GetFullPath(".\dataIN22\")
 
-        Dim dn As String
-        dn = filepath
         '指定するフォルダが存在するか確認する
-        If Not System.IO.Directory.Exists(dn) Then
+        If Not System.IO.Directory.Exists(filepath) Then
             'フォルダを作成する
             System.Windows.Forms.MessageBox.Show(
-            "フォルダー[" + dn + "]は存在しませんので，作成します。")
+            "フォルダー[" + filepath + "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(filepath)
         End If
 
@@ -1236,29 +1224,24 @@ Public Class Form25
         For Each file In System.IO.Directory.GetFiles(filepath)
             ComboBox37.Items.Add(System.IO.Path.GetFileName(file))
         Next
-        Dim files As String
         ' The same folder listing fills both the save and the load box, so they always offer the
         ' same names.
-        For Each files In System.IO.Directory.GetFiles(filepath)
-            ComboBox38.Items.Add(System.IO.Path.GetFileName(files))
+        For Each file In System.IO.Directory.GetFiles(filepath)
+            ComboBox38.Items.Add(System.IO.Path.GetFileName(file))
         Next
 
     End Sub
 
     Private Sub ComboBox38_MouseMove(sender As Object, e As MouseEventArgs) Handles ComboBox38.MouseMove
-        Dim sr As System.IO.StreamReader = Nothing
-
         Dim filepath As String
 
         filepath = Path.GetFullPath(".\dataIN22\")
 
-        Dim dn As String
-        dn = filepath
         '指定するフォルダが存在するか確認する
-        If Not System.IO.Directory.Exists(dn) Then
+        If Not System.IO.Directory.Exists(filepath) Then
             'フォルダを作成する
             System.Windows.Forms.MessageBox.Show(
-            "フォルダー[" + dn + "]は存在しませんので，作成します。")
+            "フォルダー[" + filepath + "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(filepath)
         End If
 
@@ -1275,9 +1258,8 @@ Public Class Form25
         For Each file In System.IO.Directory.GetFiles(filepath)
             ComboBox37.Items.Add(System.IO.Path.GetFileName(file))
         Next
-        Dim files As String
-        For Each files In System.IO.Directory.GetFiles(filepath)
-            ComboBox38.Items.Add(System.IO.Path.GetFileName(files))
+        For Each file In System.IO.Directory.GetFiles(filepath)
+            ComboBox38.Items.Add(System.IO.Path.GetFileName(file))
         Next
 
     End Sub
