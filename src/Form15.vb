@@ -1,8 +1,5 @@
-Imports System
 Imports System.IO
 Imports System.Text
-Imports System.Drawing
-Imports System.Drawing.Printing
 Public Class Form15
     Public canvas As Bitmap = New Bitmap(1300, 1935)
     Public gc As Graphics = Graphics.FromImage(canvas)

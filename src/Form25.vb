@@ -1,5 +1,3 @@
-Imports System.Drawing.Printing
-Imports System.Drawing.Imaging
 Imports System.IO
 Imports System.Text
 
