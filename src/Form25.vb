@@ -986,7 +986,7 @@ Public Class Form25
 
     End Sub
 
-    Private Sub Form15_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Closed
+    Private Sub Form25_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Closed
         '終了時
         Form26.Close()
         ' Closing this form also closes both output forms.
