@@ -1218,13 +1218,14 @@ Public Class Form25
         End With
         '今あるファイルを入れる
 
+        Dim files As String() = System.IO.Directory.GetFiles(filepath)
         Dim file As String
-        For Each file In System.IO.Directory.GetFiles(filepath)
+        For Each file In files
             ComboBox37.Items.Add(System.IO.Path.GetFileName(file))
         Next
         ' The same folder listing fills both the save and the load box, so they always offer the
         ' same names.
-        For Each file In System.IO.Directory.GetFiles(filepath)
+        For Each file In files
             ComboBox38.Items.Add(System.IO.Path.GetFileName(file))
         Next
 
@@ -1252,11 +1253,12 @@ Public Class Form25
         End With
         '今あるファイルを入れる
 
+        Dim files As String() = System.IO.Directory.GetFiles(filepath)
         Dim file As String
-        For Each file In System.IO.Directory.GetFiles(filepath)
+        For Each file In files
             ComboBox37.Items.Add(System.IO.Path.GetFileName(file))
         Next
-        For Each file In System.IO.Directory.GetFiles(filepath)
+        For Each file In files
             ComboBox38.Items.Add(System.IO.Path.GetFileName(file))
         Next
 
